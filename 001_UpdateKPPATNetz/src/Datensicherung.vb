@@ -31,8 +31,6 @@ Public Class Datensicherung
 
         gLogW.WriteLine("[" & DateTime.Now.ToString & "] Verbindung zum Server herstellen...")
 
-        On Error Resume Next
-
         ' The BACKUP statement names the database itself, so no initial catalog is set.
         Dim strConnect As String = "Provider=" & gProvider & ";Password=" & gSQLPasswort & ";" & "User ID=" & gSQLUser & ";" & "Data Source=" & gUrsprungsServername
 
