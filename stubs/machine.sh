@@ -26,5 +26,5 @@ if [ ! -d "$m" ]; then
   mv "$neu" "$m"
 fi
 export KPPAT_MACHINE="$m" MONO_IOMAP=all MONO_REGISTRY_PATH="$m/registry" KPPAT_SQLSERVER="$m/sqlserver" \
-  KPPAT_SPECIALFOLDERS="$m/folders" Tmp="$m/tmp" PATH="$stubs/bin:$PATH"
+  KPPAT_SPECIALFOLDERS="$m/folders" Tmp="$m/tmp" PATH="$stubs/notepad:$PATH"
 [ $# -eq 0 ] || exec "$@"
