@@ -35,7 +35,7 @@ Public Class Connection
         {"\bN'", "'"},
         {"\bOBJECT_ID\('(dbo\.)?([^']*)'\)", "'$2'"},
         {"\bsys\.indexes\b", "(SELECT name, tbl_name AS object_id FROM sqlite_master WHERE type = 'index')"},
-        {"\bsys\.tables\b", "(SELECT name FROM sqlite_master WHERE type = 'table' AND name NOT LIKE 'sqlite%')"},
+        {"\bsys\.tables\b", "(SELECT name FROM sqlite_master WHERE type = 'table' AND name NOT LIKE 'sqlite%' AND name <> 'stub_procedures')"},
         {"^\s*IF\s+EXISTS\s*(\(.*\))\s*SELECT\s+(.*?)\s+ELSE\s+SELECT\s+(.*?)\s*$", "SELECT CASE WHEN EXISTS $1 THEN $2 ELSE $3 END"},
         {"^\s*ALTER\s+INDEX\s+ALL\s+ON\s+(.*?)\s+REORGANIZE\s*$", "REINDEX $1"}}
 
