@@ -101,7 +101,7 @@ Class Dialoge
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If f.Modal AndAlso mErledigt.Add(f) Then
                 Dim feld As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                Texte.Add(If(feld Is Nothing, f.Name, CStr(feld?.GetValue(f))))
+                Texte.Add(If(feld Is Nothing, f.Name, CStr(feld.GetValue(f))))
                 f.DialogResult = If(mAntworten.Count > 0, mAntworten.Dequeue(), DialogResult.OK)
             End If
         Next

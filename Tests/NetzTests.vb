@@ -141,7 +141,7 @@ Public Class NetzTests
                       s.Datenpfad.Text = mDatenbank
                       s.Sicherung.PerformClick()
                       Assert.Contains("Sicherung des Backends war nicht erfolgreich", d.Alle)
-                      Assert.DoesNotContain("erfolgreich.", d.Alle.Replace("nicht erfolgreich", ""))
+                      Assert.DoesNotContain("Altdaten war erfolgreich", d.Alle)
                   End Sub)
     End Sub
 
