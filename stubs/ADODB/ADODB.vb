@@ -47,8 +47,9 @@ Public Class Connection
             strDatei = Wert(cs, "Data Source").Replace("\", "/")
         ElseIf strProvider.StartsWith("SQLNCLI", StringComparison.OrdinalIgnoreCase) Then
             mInstanz = Path.Combine(Environment.GetEnvironmentVariable("KPPAT_SQLSERVER"), Wert(cs, "Data Source").Split(","c)(0).Replace("\", "/"))
-            If Not File.Exists(Path.Combine(mInstanz, "logins.txt")) Then Throw New Exception("SQL Server " & Wert(cs, "Data Source") & " does not exist or access denied.")
-            If Not File.ReadAllLines(Path.Combine(mInstanz, "logins.txt")).Contains(Wert(cs, "User ID") & "=" & Wert(cs, "Password")) Then
+            Dim strLogins As String = Path.Combine(mInstanz, "logins.txt")
+            If Not File.Exists(strLogins) Then Throw New Exception("SQL Server " & Wert(cs, "Data Source") & " does not exist or access denied.")
+            If Not File.ReadAllLines(strLogins).Contains(Wert(cs, "User ID") & "=" & Wert(cs, "Password")) Then
                 Throw New Exception("Login failed for user '" & Wert(cs, "User ID") & "'.")
             End If
             ' Without an initial catalog the connection is to the server itself.
