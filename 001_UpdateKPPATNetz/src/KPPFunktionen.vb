@@ -167,15 +167,15 @@ Sub LogDatei_Bereitstellen()
 
         If strVersion = "Keine Versionsangabe gefunden" Then
             Setup.UpdateInfo.Text = "Die KPPAT-Datenbank muss auf Version 7.91 aktualisiert werden."
-        ElseIf gVersion > strVersion Then
+        ElseIf Val(gVersion) > Val(strVersion) Then
             Setup.UpdateInfo.Text = "Die KPPAT-Datenbank muss von Version " & strVersion & " auf Version 7.91 aktualisiert werden."
-        ElseIf gVersion = strVersion Then
+        ElseIf Val(gVersion) = Val(strVersion) Then
             Setup.UpdateInfo.Text = "Die KPPAT-Datenbank ist bereits aktuell."
         Else
             Setup.UpdateInfo.Text = "Die KPPAT-Datenbank hat eine höhere Version als 7.91. Bitte informieren Sie Ihren Systemadministrator."
         End If
         ' Only a database below 7.91 leaves the update enabled.
-        Setup.KPPDB.Enabled = strVersion = "Keine Versionsangabe gefunden" OrElse gVersion > strVersion
+        Setup.KPPDB.Enabled = strVersion = "Keine Versionsangabe gefunden" OrElse Val(gVersion) > Val(strVersion)
         Setup.Updatelabel.Enabled = Setup.KPPDB.Enabled
     End Sub
 

@@ -218,6 +218,7 @@ Sub LogDatei_Bereitstellen()
         ' Nullwertüberprüfung, wenn KPP vorher nicht oder nicht korrekt installiert worden ist
         If Not hKeyAT Is Nothing Then
             gInstallPfad = hKeyAT.GetValue("InstallLocation")
+            hKeyAT.Close()
         Else
             KPPNichtRegistriert.ShowDialog()
         End If
@@ -262,27 +263,28 @@ Sub LogDatei_Bereitstellen()
             On Error Resume Next
             ' Errors are ignored from here on. If the query on the newer layout with the VArt
             ' column fails, Err is set and the same lookup is retried on the older layout that has
-            ' one column per connection type. The server name is put into the SQL literal with
-            ' single quotes doubled.
+            ' one column per connection type; when that fails too, the connection counts as not
+            ' found. The server name is put into the SQL literal with single quotes doubled.
             kppADOAuswahl = ADOCnxn.Execute("Select Verbindung from _tabVerbindungen where DBName = '" & Replace(gUrsprungsServer, "'", "''") & "' and VArt ='OLEDB'")
             If Err.Number <> 0 Then
-                kppADOAuswahl = ADOCnxn.Execute("Select VerbindungOLEDB from _tabVerbindungen where DBName = '" & Replace(gUrsprungsServer, "'", "''") & "'")
                 Err.Clear()
+                kppADOAuswahl = ADOCnxn.Execute("Select VerbindungOLEDB from _tabVerbindungen where DBName = '" & Replace(gUrsprungsServer, "'", "''") & "'")
             End If
-            If Not kppADOAuswahl.EOF Then
+            If Err.Number = 0 AndAlso Not kppADOAuswahl.EOF Then
                 gUrsprungsOLEDB = (kppADOAuswahl.Fields(0).Value).ToString
                 gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Verschlüsselte Verbindung zum Server OLEDB: " & gUrsprungsOLEDB)
             Else
                 gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Verschlüsselte Verbindung zum Server OLEDB nicht gefunden, das Feld Verbindung ist leer.")
             End If
+            Err.Clear()
 
             ' ODBC-Provider ermitteln mit Behandlung, falls Feldname noch nicht geändert wurde:
             kppADOAuswahl = ADOCnxn.Execute("Select Verbindung from _tabVerbindungen where DBName = '" & Replace(gUrsprungsServer, "'", "''") & "' and VArt ='ODBC'")
             If Err.Number <> 0 Then
-                kppADOAuswahl = ADOCnxn.Execute("Select VerbindungODBC from _tabVerbindungen where DBName = '" & Replace(gUrsprungsServer, "'", "''") & "'")
                 Err.Clear()
+                kppADOAuswahl = ADOCnxn.Execute("Select VerbindungODBC from _tabVerbindungen where DBName = '" & Replace(gUrsprungsServer, "'", "''") & "'")
             End If
-            If Not kppADOAuswahl.EOF Then
+            If Err.Number = 0 AndAlso Not kppADOAuswahl.EOF Then
                 gUrsprungsODBC = (kppADOAuswahl.Fields(0).Value).ToString
                 gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Verschlüsselte Verbindung zum Server ODBC: " & gUrsprungsODBC)
             Else
@@ -306,11 +308,11 @@ Sub LogDatei_Bereitstellen()
             ' Kommentare für Front-End:
             If gUrsprungsVersionClient = "Keine Versionsangabe gefunden" Then
                 gClientText = gClientText & "Das KPPAT-Frontend muss auf Version 7.91 aktualisiert werden"
-            ElseIf gVersion > gUrsprungsVersionClient Then
+            ElseIf Val(gVersion) > Val(gUrsprungsVersionClient) Then
                 gClientText = gClientText & "Das KPPAT-Frontend muss von Version " & gUrsprungsVersionClient & " auf Version 7.91 aktualisiert werden"
                 Setup.KPPAT_Installation.Enabled = True
                 Setup.UpdateLabel.Enabled = True
-            ElseIf gVersion = gUrsprungsVersionClient Then
+            ElseIf Val(gVersion) = Val(gUrsprungsVersionClient) Then
                 gClientText = gClientText & "Das Frontend ist bereits aktuell"
                 Setup.KPPAT_Installation.Enabled = False
                 Setup.UpdateLabel.Enabled = False
@@ -335,9 +337,10 @@ Sub LogDatei_Bereitstellen()
         Exit Sub
 
 ' This is reached on failure of the registry read, the connection, or the server and version
-' queries. It only logs the error and counts it; the text and control states set so far stay as
-' they are.
+' queries. It closes the connection to the frontend, logs the error and counts it; the text and
+' control states set so far stay as they are.
 E_Alle_Server:
+        If ADOCnxn.State = ADODB.ObjectStateEnum.adStateOpen Then ADOCnxn.Close()
         ' Markieren des Fehlerzustandes
         gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Verbindung zum Server im Frontend konnte nicht ermittelt werden. Fehler: " & Err.Number & " " & Err.Description)
         gFehler = gFehler + 1
@@ -397,6 +400,7 @@ E_Alle_Server:
         gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Eintrag in Registry für " & pWas & "Link: " & reg.GetValue(pWas & "Link"))
         'Desktop aktualisieren
         Desktop_aktualisieren.WinApi.RefreshDesktop()
+        reg.Close()
 
         Exit Function
 
@@ -404,6 +408,7 @@ E_pWas:
         gLogW.WriteLine("[" & Date.Now.ToString & "] " & pWas & "-Verknüpfung konnte nicht angelegt werden, Fehler: " & Err.Number & " " & Err.Description)
         gFehler = gFehler + 1
         VerknuepfungenAnlegen = 2
+        If Not reg Is Nothing Then reg.Close()
     End Function
 
     Function fVS(strText As String) As String

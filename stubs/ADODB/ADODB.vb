@@ -22,6 +22,11 @@ Public Enum ConnectModeEnum
     adModeReadWrite = 3
 End Enum
 
+Public Enum ObjectStateEnum
+    adStateClosed = 0
+    adStateOpen = 1
+End Enum
+
 Public Class Connection
     Public Property CursorLocation As CursorLocationEnum
     Public Property Mode As ConnectModeEnum
@@ -29,6 +34,7 @@ Public Class Connection
     Public Property ConnectionTimeout As Integer = 15
     Private mDb As SqliteConnection
     Private mInstanz As String
+    Private mOffen As Boolean
 
     ' T-SQL without an SQLite form of its own, and the SQLite that does its work.
     Private Shared ReadOnly TSql As String(,) = {
@@ -53,12 +59,16 @@ Public Class Connection
                 Throw New Exception("Login failed for user '" & Wert(cs, "User ID") & "'.")
             End If
             ' Without an initial catalog the connection is to the server itself.
-            If Wert(cs, "Initial Catalog") = "" Then Return
+            If Wert(cs, "Initial Catalog") = "" Then
+                mOffen = True
+                Return
+            End If
             strDatei = Datenbank(Wert(cs, "Initial Catalog"))
         Else
             Throw New Exception("Provider cannot be found: " & strProvider)
         End If
         mDb = Oeffnen(strDatei, Mode = ConnectModeEnum.adModeRead)
+        mOffen = True
     End Sub
 
     Public Function Execute(CommandText As String) As Recordset
@@ -68,7 +78,14 @@ Public Class Connection
     Public Sub Close()
         If mDb IsNot Nothing Then mDb.Close()
         mDb = Nothing
+        mOffen = False
     End Sub
+
+    Public ReadOnly Property State As ObjectStateEnum
+        Get
+            Return If(mOffen, ObjectStateEnum.adStateOpen, ObjectStateEnum.adStateClosed)
+        End Get
+    End Property
 
     Friend Function Ausfuehren(pSql As String, pWerte As Object()) As Recordset
         If mInstanz Is Nothing Then Return Lesen(mDb, pSql, pWerte)
