@@ -93,7 +93,7 @@ Public Class Setup
         gSQLDBNAme=DBName.Text
         gSQLUser=DBBenutzer.Text
         gSQLPasswort =DBPasswort.Text
-        gServer = MeineServer.Text.ToString
+        gServer = MeineServer.Text
         ' SQL Server takes the port after a comma in Data Source. For example, "SRV\INST" with
         ' port "1433" becomes "SRV\INST,1433". gUrsprungsServername keeps this combined form.
         If Len(Portnummer.Text) <> 0 Then gServer = gServer & "," & Portnummer.Text

@@ -123,7 +123,6 @@ Sub LogDatei_Bereitstellen()
     End Sub
 
     Public Sub System_pruefen()
-        Dim tmpLaufwerk, tmpQuellPfad As String
         gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Systemprüfung...")
 
         ' Mauszeiger ändern und Meldung ausgeben  
@@ -134,12 +133,6 @@ Sub LogDatei_Bereitstellen()
         ' user from clicking during those checks.
         Application.DoEvents()
         Setup.Enabled = False
-
-        ' O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-
-        ' Setup-Pfad erkennen
-        ' O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-O.o.-
-        tmpLaufwerk = New System.IO.FileInfo(Application.ExecutablePath).DirectoryName
-        tmpQuellPfad = tmpLaufwerk & "\"
 
         Server_Auslesen() ' Welchen Server nutzt das Front-End?
         Setup.Starttext.Text = "Hinweise zum Update:"

@@ -50,8 +50,7 @@ Public Class Setup
         Select Case MsgBox("Updateprotokoll ansehen?", MsgBoxStyle.YesNo, "KPPAT Update")
             Case MsgBoxResult.Yes
 
-                Dim strLogdateiname As String = KPPFunktionen.gLogdatei
-                Shell("notepad.exe " & strLogdateiname, AppWinStyle.MaximizedFocus)
+                Shell("notepad.exe " & KPPFunktionen.gLogdatei, AppWinStyle.MaximizedFocus)
 
             Case MsgBoxResult.No
         End Select
