@@ -102,7 +102,7 @@ Err_Sicherung:
 
         KPPVorVersion.Text = "KPPAT_Sicherung" & "_" & strTag
 
-        Hinweise.Text = "Bitte geben Sie den Ordner an, in dem eine Sicherungsdatei der SQL Server Datenbank " & gSQLDBNAme & " gespeichert werden soll." & Chr(13) & Chr(10) & "Wählen Sie hierzu einen Ort aus, der von dem SQL Server aus erreichbar ist. " & Chr(13) & Chr(10) & "Insbesondere bei Memberservern der FI ist dies ausschließlich die lokale Festplatte C:"
+        Hinweise.Text = "Bitte geben Sie den Ordner an, in dem eine Sicherungsdatei der SQL Server Datenbank " & gSQLDBNAme & " gespeichert werden soll." & vbCrLf & "Wählen Sie hierzu einen Ort aus, der von dem SQL Server aus erreichbar ist. " & vbCrLf & "Insbesondere bei Memberservern der FI ist dies ausschließlich die lokale Festplatte C:"
 
     End Sub
 End Class

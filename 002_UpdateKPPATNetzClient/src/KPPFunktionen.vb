@@ -85,12 +85,11 @@ Sub LogDatei_Bereitstellen()
         If Err.Number <> 0 Then
             gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Fehler beim Kopieren von Datei " & pDatei & " Fehler: " & Err.Number & " " & Err.Description)
             gFehler = gFehler + 1
-            DateiKopieren = 0
+            DateiKopieren = False
         Else
             gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Kopiere Datei " & pDatei & " abgeschlossen.")
-            ' 1 and 0 convert to True and False for the Boolean result. Each failure also raises
-            ' gFehler.
-            DateiKopieren = 1
+            ' Each failure also raises gFehler.
+            DateiKopieren = True
         End If
         Err.Clear()
 
@@ -157,10 +156,10 @@ Sub LogDatei_Bereitstellen()
         If Err.Number <> 0 Then
             gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Fehler beim Löschen von Datei " & tmpDateipfad & " Fehler: " & Err.Number & " " & Err.Description)
             gFehler = gFehler + 1
-            DateiLoeschen = 0
+            DateiLoeschen = False
         Else
             gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Lösche Datei " & pDatei & " abgeschlossen.")
-            DateiLoeschen = 1
+            DateiLoeschen = True
         End If
         Err.Clear()
 
