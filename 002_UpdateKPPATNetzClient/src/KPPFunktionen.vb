@@ -345,8 +345,8 @@ E_Alle_Server:
     ''' </summary>
     Public Function VerknuepfungenAnlegen(pWas As String) As Integer
         On Error GoTo E_pWas
-        Dim strFrontEndAT, strLinkHKey As String
-        Dim tmpLoc, WshShell, objShortCut As Object
+        Dim strFrontEndAT, strLinkOrdner As String
+        Dim objStdRegProv, WshShell, objShortCut As Object
         Dim reg As Microsoft.Win32.RegistryKey ' Für Auslesen der Registry
 
         ' Registry, Wurzelverzeichnis HKEY_LOCAL_MACHINE. Pfad zum KPP Dateneintrag:
@@ -359,24 +359,24 @@ E_Alle_Server:
         gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Frontendsuche...")
         strFrontEndAT = gInstallPfad & "KPPAT.accde"
         gLogW.WriteLine("[" & Date.Now.ToString & "] " & pWas & "-Verknüpfung anlegen...")
-        tmpLoc = GetObject("winmgmts:{impersonationLevel=impersonate}!\\.\root\default:StdRegProv")
+        objStdRegProv = GetObject("winmgmts:{impersonationLevel=impersonate}!\\.\root\default:StdRegProv")
         WshShell = CreateObject("WScript.Shell")
         ' Hier wurde Ordnerpfad und Ordnereinträge im Verknüpfungsnamen verwendet
         Select Case pWas
             Case "Desktop"
-                strLinkHKey = WshShell.SpecialFolders("AllUsersDesktop").ToString
+                strLinkOrdner = WshShell.SpecialFolders("AllUsersDesktop").ToString
             Case "UserDesktop"
-                strLinkHKey = WshShell.SpecialFolders("Desktop").ToString
+                strLinkOrdner = WshShell.SpecialFolders("Desktop").ToString
             Case "Startmenu"
-                strLinkHKey = WshShell.SpecialFolders("AllUsersStartmenu").ToString
+                strLinkOrdner = WshShell.SpecialFolders("AllUsersStartmenu").ToString
             Case "UserStartmenu"
-                strLinkHKey = WshShell.SpecialFolders("Startmenu").ToString
+                strLinkOrdner = WshShell.SpecialFolders("Startmenu").ToString
             ' Any other value gives an empty folder, so the shortcut path then starts with a
             ' backslash.
             Case Else
-                strLinkHKey = ""
+                strLinkOrdner = ""
         End Select
-        objShortCut = WshShell.CreateShortcut(strLinkHKey & "\" & "KPP Auswahltool SQL.lnk")
+        objShortCut = WshShell.CreateShortcut(strLinkOrdner & "\" & "KPP Auswahltool SQL.lnk")
 
         objShortCut.TargetPath = gAccessPfad
         ' The frontend path is enclosed in quotes so that a path with spaces stays one argument.
@@ -388,7 +388,7 @@ E_Alle_Server:
         gLogW.WriteLine("[" & Date.Now.ToString & "] " & pWas & "-Verknüpfung wurde angelegt.")
 
         ' Verknüpfung hinter der Registry eintragen
-        tmpLoc.SetStringValue(HKEY_LOCAL_MACHINE, gKeyPathAT, pWas & "Link", strLinkHKey & "\" & "KPP Auswahltool SQL.lnk")
+        objStdRegProv.SetStringValue(HKEY_LOCAL_MACHINE, gKeyPathAT, pWas & "Link", strLinkOrdner & "\" & "KPP Auswahltool SQL.lnk")
         gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Eintrag in Registry für " & pWas & "Link: " & reg.GetValue(pWas & "Link"))
         'Desktop aktualisieren
         Desktop_aktualisieren.WinApi.RefreshDesktop()
