@@ -88,7 +88,6 @@ Sub LogDatei_Bereitstellen()
             DateiKopieren = False
         Else
             gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Kopiere Datei " & pDatei & " abgeschlossen.")
-            ' Each failure also raises gFehler.
             DateiKopieren = True
         End If
         Err.Clear()
